@@ -30,51 +30,57 @@ Public NotInheritable Class MainPage
             Dim url As String = "http://public.dejizo.jp/NetDicV09.asmx/SearchDicItemLite?Dic=EdictJE&Word={0}&Scope=HEADWORD&Match=STARTWITH&Merge=AND&Prof=XML&PageSize=20&PageIndex=0"
             Dim searchUrl = String.Format(url, Uri.EscapeDataString(dicTextBox.Text))
 
-            Dim xml As String
-            Dim httpClient As HttpClient = New HttpClient()
-            xml = Await httpClient.GetStringAsync(searchUrl)
+            Dim failed As Boolean = False
+            Try
+                Dim xml As String
+                Dim httpClient As HttpClient = New HttpClient()
+                xml = Await httpClient.GetStringAsync(searchUrl)
 
-            ' This must match the root tag text exactly. Otherwise the elements keep the
-            ' service namespace, the unqualified queries below find nothing, and the grid gets
-            ' an empty list.
-            xml = xml.Replace("<SearchDicItemResult xmlns:xsi=""http://www.w3.org/2001/XMLSchema-instance"" xmlns:xsd=""http://www.w3.org/2001/XMLSchema"" xmlns=""http://btonic.est.co.jp/NetDic/NetDicV09"">", "<SearchDicItemResult >")
+                ' This must match the root tag text exactly. Otherwise the elements keep the
+                ' service namespace, the unqualified queries below find nothing, and the grid gets
+                ' an empty list.
+                xml = xml.Replace("<SearchDicItemResult xmlns:xsi=""http://www.w3.org/2001/XMLSchema-instance"" xmlns:xsd=""http://www.w3.org/2001/XMLSchema"" xmlns=""http://btonic.est.co.jp/NetDic/NetDicV09"">", "<SearchDicItemResult >")
 
-            Dim xmlXDoc As XElement = XElement.Parse(xml)
+                Dim xmlXDoc As XElement = XElement.Parse(xml)
 
-            ' On zero hits the method returns here, so the grid keeps its previous results.
-            If xmlXDoc...<ItemCount>.Value = "0" Then
-                Dim dialog As MessageDialog = New MessageDialog("該当する単語がありません。")
-                Await dialog.ShowAsync()
-                Return
-            End If
+                ' On zero hits the method returns here, so the grid keeps its previous results.
+                If xmlXDoc...<ItemCount>.Value = "0" Then
+                    Dim dialog As MessageDialog = New MessageDialog("該当する単語がありません。")
+                    Await dialog.ShowAsync()
+                    Return
+                End If
 
-            Dim result As List(Of dicInfo) = New List(Of dicInfo)
-            ' One item request runs per headword, one after another, and the grid updates only
-            ' after all of them finish.
-            For Each word As XElement In From d In xmlXDoc...<DicItemTitle> Select d
+                Dim result As List(Of dicInfo) = New List(Of dicInfo)
+                ' One item request runs per headword, one after another, and the grid updates only
+                ' after all of them finish.
+                For Each word As XElement In From d In xmlXDoc...<DicItemTitle> Select d
 
-                Dim 英文 As String = word.Element("ItemID").Value
+                    Dim 英文 As String = word.Element("ItemID").Value
 
-                Dim uri2 As String = "http://public.dejizo.jp/NetDicV09.asmx/GetDicItemLite?Dic=EdictJE&Item={0}&Loc=&Prof=XML"
-                Dim itemUrl = String.Format(uri2, 英文)
+                    Dim uri2 As String = "http://public.dejizo.jp/NetDicV09.asmx/GetDicItemLite?Dic=EdictJE&Item={0}&Loc=&Prof=XML"
+                    Dim itemUrl = String.Format(uri2, 英文)
 
-                Dim xml2 As String
-                Dim httpClient2 As HttpClient = New HttpClient()
-                xml2 = Await httpClient2.GetStringAsync(itemUrl)
-                xml2 = xml2.Replace("<GetDicItemResult xmlns:xsi=""http://www.w3.org/2001/XMLSchema-instance"" xmlns:xsd=""http://www.w3.org/2001/XMLSchema"" xmlns=""http://btonic.est.co.jp/NetDic/NetDicV09"">", "<GetDicItemResult>")
-                xml2 = xml2.Replace("<div class=""NetDicBody"" xml:space=""preserve"" xmlns="""">", "<div>")
-                Dim xmlXDoc2 As XElement = XElement.Parse(xml2)
+                    Dim xml2 As String
+                    Dim httpClient2 As HttpClient = New HttpClient()
+                    xml2 = Await httpClient2.GetStringAsync(itemUrl)
+                    xml2 = xml2.Replace("<GetDicItemResult xmlns:xsi=""http://www.w3.org/2001/XMLSchema-instance"" xmlns:xsd=""http://www.w3.org/2001/XMLSchema"" xmlns=""http://btonic.est.co.jp/NetDic/NetDicV09"">", "<GetDicItemResult>")
+                    xml2 = xml2.Replace("<div class=""NetDicBody"" xml:space=""preserve"" xmlns="""">", "<div>")
+                    Dim xmlXDoc2 As XElement = XElement.Parse(xml2)
 
-                ' This takes the first span anywhere in the item document.
-                Dim 漢字 As String = xmlXDoc2...<span>.Value
-                Dim 意味 As String = xmlXDoc2...<Body>.<div>.<div>.Value
+                    ' This takes the first span anywhere in the item document.
+                    Dim 漢字 As String = xmlXDoc2...<span>.Value
+                    Dim 意味 As String = xmlXDoc2...<Body>.<div>.<div>.Value
 
-                ' The span text fills 英文, which the first TextBlock in the template shows.
-                result.Add(New dicInfo With {.英文 = 漢字, .意味 = 意味})
+                    ' The span text fills 英文, which the first TextBlock in the template shows.
+                    result.Add(New dicInfo With {.英文 = 漢字, .意味 = 意味})
 
-            Next
+                Next
 
-            GridView1.ItemsSource = result
+                GridView1.ItemsSource = result
+            Catch ex As Exception
+                failed = True
+            End Try
+            If failed Then Await New MessageDialog("検索に失敗しました。").ShowAsync()
         Else
             dicTextBox.Focus(Windows.UI.Xaml.FocusState.Pointer)
         End If

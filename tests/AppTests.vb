@@ -62,6 +62,13 @@ Public Class AppTests
     <Fact>
     Sub SearchShowsEachHitWithItsMeaning()
         Assert.Equal("grid: 猫 | (n) cat; 猫舌 | (n) dislike of very hot food or drink", Search("猫"))
+        ' With the service out of reach, the failure shows instead of ending the app.
+        HttpClient.DefaultProxy = New WebProxy("http://127.0.0.1:8092")
+        Try
+            Assert.Equal("dialog: 検索に失敗しました。", Search("猫"))
+        Finally
+            HttpClient.DefaultProxy = New WebProxy("http://127.0.0.1:8091")
+        End Try
     End Sub
 
     <Fact>
