@@ -24,7 +24,7 @@ Public NotInheritable Partial Class App
         Dim rootFrame = CType(Window.Current.Content, Frame)
         ' This runs on every launch, before the frame check, so the pane handler can be
         ' attached more than once.
-        Me.SettinsgLoad()
+        Me.SettingsLoad()
         ' ウィンドウに既にコンテンツが表示されている場合は、アプリケーションの初期化を繰り返さず、
         ' ウィンドウがアクティブであることだけを確認してください
         If rootFrame Is Nothing Then
@@ -53,7 +53,7 @@ Public NotInheritable Partial Class App
     ' アプリケーションの[設定]は、
     '  //ランタイムがこの関数で設定を取得させ、
     '  // [設定]ペインが表示されようとするときです。
-    Public Sub SettinsgLoad()
+    Public Sub SettingsLoad()
         Dim pane As SettingsPane = SettingsPane.GetForCurrentView()
 
         AddHandler pane.CommandsRequested, AddressOf Me.onCommandsRequested
