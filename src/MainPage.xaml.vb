@@ -55,10 +55,10 @@ Public NotInheritable Class MainPage
                 ' after all of them finish.
                 For Each word As XElement In From d In xmlXDoc...<DicItemTitle> Select d
 
-                    Dim 英文 As String = word.Element("ItemID").Value
+                    Dim itemId As String = word.Element("ItemID").Value
 
                     Dim uri2 As String = "http://public.dejizo.jp/NetDicV09.asmx/GetDicItemLite?Dic=EdictJE&Item={0}&Loc=&Prof=XML"
-                    Dim itemUrl = String.Format(uri2, 英文)
+                    Dim itemUrl = String.Format(uri2, itemId)
 
                     Dim xml2 As String
                     Dim httpClient2 As HttpClient = New HttpClient()
