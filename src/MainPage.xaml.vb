@@ -53,7 +53,7 @@ Public NotInheritable Class MainPage
                 Dim result As List(Of dicInfo) = New List(Of dicInfo)
                 ' One item request runs per headword, one after another, and the grid updates only
                 ' after all of them finish.
-                For Each word As XElement In From d In xmlXDoc...<DicItemTitle> Select d
+                For Each word As XElement In xmlXDoc...<DicItemTitle>
 
                     Dim itemId As String = word.Element("ItemID").Value
 
