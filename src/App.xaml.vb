@@ -109,7 +109,7 @@ Public NotInheritable Partial Class App
 
     End Sub
     Private Async Sub PrivacyPolicyShow()
-        Dim success As Boolean = Await Windows.System.Launcher.LaunchUriAsync(New Uri("http://privacy.example/privacypolicy.htm"))
+        Await Windows.System.Launcher.LaunchUriAsync(New Uri("http://privacy.example/privacypolicy.htm"))
     End Sub
 
 End Class
