@@ -15,7 +15,7 @@ Public NotInheritable Partial Class App
     ''' </summary>
     Private Const SID_About As String = "About"
     Private Const SLB_About As String = "このアプリについて"
-    Private Const PRIVACY_ABOUT As String = "プライバシーポリシー"
+    Private Const PRIVACY_POLICY As String = "プライバシーポリシー"
 
     Public Sub New()
         InitializeComponent()
@@ -69,7 +69,7 @@ Public NotInheritable Partial Class App
 
             ' The Id and the label are the same string, and the Id is what the Select Case
             ' below compares.
-            Dim command2 As SettingsCommand = New SettingsCommand(PRIVACY_ABOUT, PRIVACY_ABOUT, scmd)
+            Dim command2 As SettingsCommand = New SettingsCommand(PRIVACY_POLICY, PRIVACY_POLICY, scmd)
             args.Request.ApplicationCommands.Add(command2)
 
         End If
@@ -82,7 +82,7 @@ Public NotInheritable Partial Class App
             Case SID_About
                 ' このアプリについて
                 ShowAbout()
-            Case PRIVACY_ABOUT
+            Case PRIVACY_POLICY
                 PrivacyPolicyShow()
         End Select
     End Sub
